@@ -191,7 +191,7 @@ Public Class GE_GnrIfo
         _ArchZip = NomArchZip
         If Not EsOk Then
             Msg_Set("Nada que enviar")
-            If _EsIniTmr Then
+            If TmrExe.EsIniTmr Then
                 TmrExe.Ini_Tmr()
             End If
             spgPro.AutoIncrement = False
@@ -236,7 +236,7 @@ Public Class GE_GnrIfo
             _BD = .BD
             _EsWinAut = .EsWinAut
             _Usr = .Usr
-            Dim Crpt As New MgrCryt.Simple3Des("Password")
+            Dim Crpt As New MgrCryt.Simple3Des("<encryption-key>")
             ' The password is kept decrypted in memory for StrCnx_Obt.
             _Psw = Crpt.DecryptData(.Psw)
 
@@ -621,7 +621,7 @@ Public Class GE_GnrIfo
         End If
     End Sub
 
-    Private Sub mnuSal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSal.Click
+    Private Sub mnuSal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSal.Click, SalirToolStripMenuItem1.Click
         ' Lets FormClosing allow the close instead of minimizing.
         _EsCrrByMnu = True
         Close()
