@@ -46,14 +46,11 @@ Namespace Dalrenix
 
             e.Graphics.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
             For S As Integer = 0 To NUMSEG - 1
-                If _TransistionSegment < 0 Then
-                    Clr = Color.LightGray
-                ElseIf S = _TransistionSegment Then
+                Clr = Color.LightGray
+                If S = _TransistionSegment Then
                     Clr = ActiveSegmentColour
-                ElseIf S = (_TransistionSegment + NUMSEG - 1) Mod NUMSEG Then
+                ElseIf _TransistionSegment >= 0 AndAlso S = (_TransistionSegment + NUMSEG - 1) Mod NUMSEG Then
                     Clr = TransistionSegmentColour
-                Else
-                    Clr = Color.LightGray
                 End If
                 Dim Ang As Double = 2 * Math.PI * S / NUMSEG
                 Using P As New Pen(Clr, 2)
