@@ -155,11 +155,11 @@ INSERT INTO GE_Imprf VALUES ('IVA','Impuesto al valor agregado',16,1,1), ('ISR',
         Dim Web As Process = Nothing
         Dim Sql As Process = Nothing
         Dim Frm As GE_GnrIfo = Frm_Sql(Fldr, Sql, Url:=String.Format("http://127.0.0.1:{0}/", Prt))
+        Dim Hilo As New Thread(Sub()
+                                   Thread.Sleep(10000)
+                                   Web = Prc_Ini("WebRcp.exe", Prt.ToString, Rcp)
+                               End Sub)
         Try
-            Dim Hilo As New Thread(Sub()
-                                       Thread.Sleep(10000)
-                                       Web = Prc_Ini("WebRcp.exe", Prt.ToString, Rcp)
-                                   End Sub)
             Hilo.Start()
             Frm.cmdEnv.PerformClick()
             Esp(Function() Directory.Exists(Path.Combine(Fldr, "..", "RcpBak")), 120)
@@ -167,6 +167,8 @@ INSERT INTO GE_Imprf VALUES ('IVA','Impuesto al valor agregado',16,1,1), ('ISR',
             Assert.Contains("Reintento 1 de 20...", Log(Frm))
             Assert.Single(Directory.GetFiles(Rcp))
         Finally
+            ' A receiver started after a quick failure would outlive the run.
+            Hilo.Join()
             Frm.Dispose()
             Sql.Kill()
             Web.Kill()
