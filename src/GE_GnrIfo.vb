@@ -674,9 +674,9 @@ Public Class GE_GnrIfo
         CmdLnArgs = Environment.GetCommandLineArgs()
         For Each CmdLnArg As String In CmdLnArgs
             ' A case-insensitive substring test over every argument, including the executable path
-            ' in element 0. Each match calls IniBatch.
+            ' in element 0. Each match runs IniBatch once the window is up.
             If CmdLnArg.ToUpper.Contains("/I") Then
-                IniBatch()
+                BeginInvoke(New MethodInvoker(AddressOf IniBatch))
             End If
         Next
         Scr_Mdo()

@@ -129,7 +129,8 @@ Public Class PrbVnt
         Frm.Dispose()
     End Sub
 
-    ' The program itself, started with /I: its window starts minimized and out of the taskbar.
+    ' The program itself, started with /I: its window starts minimized and out of the taskbar, and
+    ' its title, as X shows it, counts down to the send.
     <Fact>
     Public Sub J6_Inicio_Batch()
         Dim Ini As New ProcessStartInfo("mono", """" & Path.Combine(DirExe, "GnrIfo.exe") & """ /I") With {.UseShellExecute = False}
@@ -137,7 +138,7 @@ Public Class PrbVnt
         Dim Prc As Process = Process.Start(Ini)
         Try
             Esp(Function() Cmd_Sal("xdotool", "search --name Lattice").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).
-                    Any(Function(W) Regex.IsMatch(Est_X(W), "Iconic(.|\n)*SKIP_TASKBAR")), 30)
+                    Any(Function(W) Regex.IsMatch(Est_X(W), "Iconic(.|\n)*SKIP_TASKBAR(.|\n)*""Generar Informaci\S+ Lattice - \d\d:\d\d:\d\d""")), 30)
         Finally
             Prc.Kill()
         End Try
@@ -148,9 +149,9 @@ Public Class PrbVnt
         Return Prc.StandardOutput.ReadToEnd
     End Function
 
-    ' The window's state as the window manager holds it.
+    ' The window's state and title as the window manager holds them.
     Private Function Est_X(ByVal Vnt As String) As String
-        Return Cmd_Sal("xprop", "-id " & Vnt & " WM_STATE _NET_WM_STATE")
+        Return Cmd_Sal("xprop", "-id " & Vnt & " WM_STATE _NET_WM_STATE _NET_WM_NAME")
     End Function
 
     ' The X window that Mono draws the form in.
