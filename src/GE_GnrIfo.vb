@@ -674,12 +674,12 @@ Public Class GE_GnrIfo
         CmdLnArgs = Environment.GetCommandLineArgs()
         For Each CmdLnArg As String In CmdLnArgs
             ' A case-insensitive substring test over every argument, including the executable path
-            ' in element 0. Each match runs IniBatch once the window is up.
+            ' in element 0. Each match runs IniBatch once the window is up; Scr_Mdo runs after it.
             If CmdLnArg.ToUpper.Contains("/I") Then
                 BeginInvoke(New MethodInvoker(AddressOf IniBatch))
             End If
         Next
-        Scr_Mdo()
+        BeginInvoke(New MethodInvoker(AddressOf Scr_Mdo))
     End Sub
 
     Private Sub GE_GnrIfo_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles MyBase.FormClosing

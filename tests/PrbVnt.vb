@@ -130,15 +130,30 @@ Public Class PrbVnt
     End Sub
 
     ' The program itself, started with /I: its window starts minimized and out of the taskbar, and
-    ' its title, as X shows it, counts down to the send.
+    ' its title, as X shows it, counts down to the send. Brought back, a click on Det stops it.
     <Fact>
     Public Sub J6_Inicio_Batch()
+        Dim Frm As GE_GnrIfo = Frm_Crg()
+        Dim Det As Drawing.Point = Frm.PointToClient(Frm.cmdDet.PointToScreen(New Drawing.Point(Frm.cmdDet.Width \ 2, Frm.cmdDet.Height \ 2)))
+        Frm.Dispose()
         Dim Ini As New ProcessStartInfo("mono", """" & Path.Combine(DirExe, "GnrIfo.exe") & """ /I") With {.UseShellExecute = False}
         Ini.EnvironmentVariables("HOME") = Path.GetDirectoryName(Fldr_Nvo())
         Dim Prc As Process = Process.Start(Ini)
+        Dim Vnt As String = Nothing
         Try
-            Esp(Function() Cmd_Sal("xdotool", "search --name Lattice").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).
-                    Any(Function(W) Regex.IsMatch(Est_X(W), "Iconic(.|\n)*SKIP_TASKBAR(.|\n)*""Generar Informaci\S+ Lattice - \d\d:\d\d:\d\d""")), 30)
+            Esp(Function()
+                    Vnt = Cmd_Sal("xdotool", "search --name Lattice").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).
+                        FirstOrDefault(Function(W) Regex.IsMatch(Est_X(W), "Iconic(.|\n)*SKIP_TASKBAR(.|\n)*""Generar Informaci\S+ Lattice - \d\d:\d\d:\d\d"""))
+                    Return Vnt IsNot Nothing
+                End Function, 30)
+            Cmd_Sal("xdotool", "windowmap " & Vnt & " windowactivate " & Vnt)
+            ' Clicked at Det's place until the title stands still; a click before the window shows is lost.
+            Esp(Function()
+                    Cmd_Sal("xdotool", String.Format("mousemove --window {0} {1} {2} click 1", Vnt, Det.X, Det.Y))
+                    Dim Tit As String = Est_X(Vnt)
+                    Threading.Thread.Sleep(1500)
+                    Return Est_X(Vnt) = Tit
+                End Function, 15)
         Finally
             Prc.Kill()
         End Try
