@@ -131,7 +131,7 @@ Public Class GE_GnrIfo
         Dim Zip As New Dalrenix.MgrZip
 
         EsOk = False
-        NomArchZip = String.Format("{0}_Env_{1:yyyy-MM-dd_hhmmss}.zip", _Suc, Now)
+        NomArchZip = String.Format("{0}_Env_{1:yyyy-MM-dd_HHmmss}.zip", _Suc, Now)
         ArchZip = My.Computer.FileSystem.CombinePath(FldrPro, NomArchZip)
         NomArchXZip = ArchZip
         ' The folder is listed once to size the array and once to fill it. An empty folder gives a
@@ -152,6 +152,7 @@ Public Class GE_GnrIfo
                 Zip.Archs_Zip(_ArrArch, NomArchXZip, False)
                 EsOk = True
             Catch Ex As Exception
+                Msg_Set(String.Format("Error: {0}", Ex.Message))
                 EsOk = False
             End Try
         Else
@@ -199,6 +200,8 @@ Public Class GE_GnrIfo
         Else
             Try
                 Msg_Set(String.Format("Enviando {0}", ExpMin))
+                ' Each package gets its own MAXRETRY retries.
+                _NumRetry = 0
                 Arch_Env(NomArchZip)
                 ' The date is recorded as soon as the upload is queued, before the server has
                 ' answered.
@@ -341,7 +344,7 @@ Public Class GE_GnrIfo
             Debug.WriteLine(DR.Table.Columns(I).DataType.ToString)
             Select Case DR.Table.Columns(I).DataType.ToString
                 Case "System.DateTime"
-                    Lcam.Append(String.Format("{0}'{1:yyyyMMdd hh:nn}'", Sep, DR(I)))
+                    Lcam.Append(String.Format("{0}'{1:yyyyMMdd HH:mm}'", Sep, DR(I)))
                 Case "System.Boolean", "System.Int16", "System.Int32"
                     Lcam.Append(String.Format(Cultura, "{0}{1}", Sep, DR(I)))
                 Case "System.Decimal"
@@ -590,11 +593,12 @@ Public Class GE_GnrIfo
         Suc = txtSuc.Text.Trim
         GnrIfo(FldrProceso, Suc, FchDes, FchHas, _BD)
         Archs_Zip(FldrProceso, NomArchZip, EsOk)
-        ' Removes the XML and XSC files just listed, leaving only the package in Prod.
-        Archs_Brr(_ArrArch)
+        ' Once the package is written, removes the XML and XSC files just listed, leaving only the
+        ' package in Prod.
+        If EsOk Then Archs_Brr(_ArrArch)
         spgPro.AutoIncrement = False
         spgPro.TransistionSegment = -1
-        Msg_Set("--->Información generada<---")
+        If EsOk Then Msg_Set("--->Información generada<---")
     End Sub
 
     Private Sub cmdGnrEnv_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGnrEnv.Click
@@ -619,6 +623,7 @@ Public Class GE_GnrIfo
         If DlgCfg.DialogResult = DialogResult.OK Then
             Prf_Crg()
         End If
+        DlgCfg.Dispose()
     End Sub
 
     Private Sub mnuSal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuSal.Click, SalirToolStripMenuItem1.Click
@@ -736,18 +741,19 @@ Public Class GE_GnrIfo
         Msg_Set(String.Format("Completado {0}%", e.ProgressPercentage))
     End Sub
 
-    Private Sub WebClt_UploadFileCompleted(ByVal sendesr As Object, ByVal e As System.Net.UploadFileCompletedEventArgs)
+    Private Async Sub WebClt_UploadFileCompleted(ByVal sendesr As Object, ByVal e As System.Net.UploadFileCompletedEventArgs)
         If e.Cancelled Then
             Msg_Set("Cancelado")
         End If
 
         If e.Error IsNot Nothing Then
             Msg_Set(String.Format("Error: {0}", e.Error.Message))
-            ' The counter counts failures. Once it passes MAXRETRY, no new upload starts and the
-            ' package stays in the Gnrd folder.
+            ' The counter counts this package's failures. Once it passes MAXRETRY, no new upload
+            ' starts and the package stays in the Gnrd folder. The window keeps working during the
+            ' wait.
             _NumRetry = _NumRetry + 1
             Msg_Set("    Esperando 1 Min para reintentar...")
-            System.Threading.Thread.Sleep(60000)
+            Await System.Threading.Tasks.Task.Delay(60000)
             If _NumRetry <= MAXRETRY Then
                 Msg_Set(String.Format("    Reintento {0} de {1}...", _NumRetry, MAXRETRY))
                 Arch_Env(_ArchZip)
@@ -843,6 +849,7 @@ Public Class GE_GnrIfo
         Dim Qry As String = ""
         Dim SufPM As String
         Dim NvaFchDes As Date
+        Dim ArchsGnrd As New List(Of String)
 
         SufPM = Suc.Trim.ToUpper
         FchDesFlt = FchDes.ToString("yyyyMMdd")
@@ -893,14 +900,19 @@ Public Class GE_GnrIfo
 
             Msg_Set(String.Format("Buscando {0}...", NomTbl))
             Dta = DT_Obt(NomTbl, Qry, SufPM)
-            ' DT_Obt returns Nothing after logging any query or connection error. No files are
-            ' written for that table, and the zip goes ahead without it.
+            ' DT_Obt returns Nothing after logging any query or connection error. The files of the
+            ' tables before it are then removed and the run stops there, so no package goes out
+            ' without that table and the pickers keep the range.
             If Not Dta Is Nothing Then
                 Msg_Set(String.Format("Generando {0} ({1})...", NomTbl, Dta.Rows.Count))
                 If Not Dta Is Nothing Then
                     Dta.WriteXml(NomArchDat)
                     Dta.WriteXmlSchema(NomArchEsq)
+                    ArchsGnrd.AddRange({NomArchDat, NomArchEsq})
                 End If
+            Else
+                Archs_Brr(ArchsGnrd.ToArray)
+                Return
             End If
         Next
 

@@ -105,7 +105,19 @@ INSERT INTO GE_Imprf VALUES ('IVA','Impuesto al valor agregado',16,1,1), ('ISR',
             Frm = Frm_Sql(Fldr, Sql, "otra")
             Frm.cmdGnr.PerformClick()
             Assert.Contains("Login failed for user 'gnrifo'.", Log(Frm))
+            Assert.DoesNotContain("Información generada", Log(Frm))
             Assert.Empty(Directory.GetFiles(Path.Combine(Fldr, "Prod")))
+            Frm.Dispose()
+
+            ' One table that cannot be read: no package without it, and the pickers keep the range.
+            Sql.Kill()
+            Fldr = Fldr_Nvo()
+            Frm = Frm_Sql(Fldr, Sql)
+            Process.Start("sqlite3", """" & Path.Combine(Fldr, "..", "Lat.db") & """ ""DROP TABLE GE_Imprf""").WaitForExit()
+            Frm.cmdGnr.PerformClick()
+            Assert.Contains("no such table: GE_Imprf", Log(Frm))
+            Assert.Empty(Directory.GetFiles(Path.Combine(Fldr, "Prod")))
+            Assert.Equal(#12/10/2026#, Frm.dtpHas.Value.Date)
         Finally
             Frm.Dispose()
             Sql.Kill()
@@ -160,10 +172,14 @@ INSERT INTO GE_Imprf VALUES ('IVA','Impuesto al valor agregado',16,1,1), ('ISR',
                                    Web = Prc_Ini("WebRcp.exe", Prt.ToString, Rcp)
                                End Sub)
         Try
+            ' Twenty failures of earlier packages leave this one its own retries.
+            Frm.GetType.GetField("_NumRetry", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Frm, 20)
             Hilo.Start()
             Frm.cmdEnv.PerformClick()
+            ' The window keeps working during the minute's wait.
+            Esp(Function() Log(Frm).Contains("Esperando 1 Min para reintentar..."), 10)
+            Assert.DoesNotContain("Reintento", Log(Frm))
             Esp(Function() Directory.Exists(Path.Combine(Fldr, "..", "RcpBak")), 120)
-            Assert.Contains("Esperando 1 Min para reintentar...", Log(Frm))
             Assert.Contains("Reintento 1 de 20...", Log(Frm))
             Assert.Single(Directory.GetFiles(Rcp))
         Finally
