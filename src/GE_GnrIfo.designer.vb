@@ -27,7 +27,7 @@ Partial Class GE_GnrIfo
         Me.GroupBox1 = New System.Windows.Forms.GroupBox()
         Me.txtSvr = New System.Windows.Forms.TextBox()
         Me.txtSuc = New System.Windows.Forms.TextBox()
-        Me.lblIdRIC = New System.Windows.Forms.Label()
+        Me.lblSuc = New System.Windows.Forms.Label()
         Me.lblSvr = New System.Windows.Forms.Label()
         Me.GroupBox2 = New System.Windows.Forms.GroupBox()
         Me.lblFldr = New System.Windows.Forms.Label()
@@ -81,7 +81,7 @@ Partial Class GE_GnrIfo
         '
         Me.GroupBox1.Controls.Add(Me.txtSvr)
         Me.GroupBox1.Controls.Add(Me.txtSuc)
-        Me.GroupBox1.Controls.Add(Me.lblIdRIC)
+        Me.GroupBox1.Controls.Add(Me.lblSuc)
         Me.GroupBox1.Controls.Add(Me.lblSvr)
         Me.GroupBox1.Location = New System.Drawing.Point(2, 26)
         Me.GroupBox1.Name = "GroupBox1"
@@ -106,14 +106,14 @@ Partial Class GE_GnrIfo
         Me.txtSuc.Size = New System.Drawing.Size(70, 21)
         Me.txtSuc.TabIndex = 3
         '
-        'lblIdRIC
+        'lblSuc
         '
-        Me.lblIdRIC.AutoSize = True
-        Me.lblIdRIC.Location = New System.Drawing.Point(7, 49)
-        Me.lblIdRIC.Name = "lblIdRIC"
-        Me.lblIdRIC.Size = New System.Drawing.Size(28, 13)
-        Me.lblIdRIC.TabIndex = 2
-        Me.lblIdRIC.Text = "Suc:"
+        Me.lblSuc.AutoSize = True
+        Me.lblSuc.Location = New System.Drawing.Point(7, 49)
+        Me.lblSuc.Name = "lblSuc"
+        Me.lblSuc.Size = New System.Drawing.Size(28, 13)
+        Me.lblSuc.TabIndex = 2
+        Me.lblSuc.Text = "Suc:"
         '
         'lblSvr
         '
@@ -498,7 +498,7 @@ Partial Class GE_GnrIfo
     Friend WithEvents sb As System.Windows.Forms.StatusStrip
     Friend WithEvents lblSt As System.Windows.Forms.ToolStripStatusLabel
     Friend WithEvents lstLog As System.Windows.Forms.ListBox
-    Friend WithEvents lblIdRIC As System.Windows.Forms.Label
+    Friend WithEvents lblSuc As System.Windows.Forms.Label
     Friend WithEvents txtSuc As System.Windows.Forms.TextBox
     Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
     Friend WithEvents cmdIni As System.Windows.Forms.Button

@@ -667,7 +667,7 @@ Public Class GE_GnrIfo
         _LTbls = My.Settings.LTbls
     End Sub
 
-    Private Sub GE_RICClt_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+    Private Sub GE_GnrIfo_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
         Prf_Grd()
         ' Removes the tray icon at once rather than leaving it until the mouse passes over it.
         ntfPro.Visible = False
@@ -741,7 +741,7 @@ Public Class GE_GnrIfo
         Msg_Set(String.Format("Completado {0}%", e.ProgressPercentage))
     End Sub
 
-    Private Async Sub WebClt_UploadFileCompleted(ByVal sendesr As Object, ByVal e As System.Net.UploadFileCompletedEventArgs)
+    Private Async Sub WebClt_UploadFileCompleted(ByVal sender As Object, ByVal e As System.Net.UploadFileCompletedEventArgs)
         If e.Cancelled Then
             Msg_Set("Cancelado")
         End If
