@@ -126,14 +126,12 @@ Public Class GE_GnrIfo
 
     Private Sub Archs_Zip(ByVal FldrPro As String, ByRef NomArchXZip As String, ByRef EsOk As Boolean)
         Dim A As Integer
-        Dim ArchZip As String = ""
         Dim NomArchZip As String = ""
         Dim Zip As New Dalrenix.MgrZip
 
         EsOk = False
         NomArchZip = String.Format("{0}_Env_{1:yyyy-MM-dd_HHmmss}.zip", _Suc, Now)
-        ArchZip = My.Computer.FileSystem.CombinePath(FldrPro, NomArchZip)
-        NomArchXZip = ArchZip
+        NomArchXZip = My.Computer.FileSystem.CombinePath(FldrPro, NomArchZip)
         ' The folder is listed once to size the array and once to fill it. An empty folder gives a
         ' zero-length array and EsOk stays False.
         ReDim _ArrArch(My.Computer.FileSystem.GetFiles(FldrPro, FileIO.SearchOption.SearchTopLevelOnly, "*.x*").Count - 1)
