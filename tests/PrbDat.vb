@@ -35,7 +35,7 @@ INSERT INTO GE_Imprf VALUES ('IVA','Impuesto al valor agregado',16,1,1), ('ISR',
     End Function
 
     <Fact>
-    Public Sub J2_Configuracion_Conexion()
+    Public Sub Configuracion_Conexion()
         Dim Frm As GE_GnrIfo = Frm_Crg()
         Cnx_Cfg(Frm, "127.0.0.1,14330", USR, PSW)
         Assert.Equal("127.0.0.1,14330|Lat|False|gnrifo", String.Join("|", Cfg.Svr, Cfg.BD, Cfg.EsWinAut, Cfg.Usr))
@@ -68,7 +68,7 @@ INSERT INTO GE_Imprf VALUES ('IVA','Impuesto al valor agregado',16,1,1), ('ISR',
     End Sub
 
     <Fact>
-    Public Sub J3_Generar_Archivos()
+    Public Sub Generar_Archivos()
         Dim Fldr As String = Fldr_Nvo()
         Dim Sql As Process = Nothing
         Dim Frm As GE_GnrIfo = Frm_Sql(Fldr, Sql)
@@ -125,7 +125,7 @@ INSERT INTO GE_Imprf VALUES ('IVA','Impuesto al valor agregado',16,1,1), ('ISR',
     End Sub
 
     <Fact>
-    Public Sub J4_Enviar_Archivos()
+    Public Sub Enviar_Archivos()
         Dim Fldr As String = Fldr_Nvo()
         Dim Rcp As String = Path.Combine(Fldr, "..", "Rcp")
         Dim Bak As String = Path.Combine(Fldr, "..", "RcpBak")
@@ -160,7 +160,7 @@ INSERT INTO GE_Imprf VALUES ('IVA','Impuesto al valor agregado',16,1,1), ('ISR',
 
     ' The receiver is down at the first try and comes up during the minute's wait.
     <Fact>
-    Public Sub J4_Reintento()
+    Public Sub Enviar_Reintento()
         Dim Fldr As String = Fldr_Nvo()
         Dim Rcp As String = Path.Combine(Fldr, "..", "Rcp")
         Dim Prt As Integer = Prt_Lbr()

@@ -4,7 +4,7 @@ Imports System.Text.RegularExpressions
 Public Class PrbVnt
 
     <Fact>
-    Public Sub J1_Inicio_Carga_Preferencias()
+    Public Sub Inicio_Carga_Preferencias()
         Dim Fldr As String = Fldr_Nvo()
         Dim Frm As GE_GnrIfo = Frm_Crg(Sub()
                                           Cfg.SvrWeb = "http://127.0.0.1:8088/"
@@ -46,7 +46,7 @@ Public Class PrbVnt
     End Sub
 
     <Fact>
-    Public Sub J8_Log_Copia_Y_Limpia()
+    Public Sub Log_Copia_Y_Limpia()
         Dim Frm As GE_GnrIfo = Frm_Crg()
         Frm.lstLog.Items.AddRange({"Procesando GE_EncCDV", "Listo"})
         Frm.cmdCopLog.PerformClick()
@@ -57,7 +57,7 @@ Public Class PrbVnt
     End Sub
 
     <Fact>
-    Public Sub J9_Campos_Guardan_Url_Sucursal_Y_Carpeta()
+    Public Sub Campos_Guardan_Url_Sucursal_Y_Carpeta()
         Dim Fldr As String = Fldr_Nvo()
         Dim Frm As GE_GnrIfo = Frm_Crg()
 
@@ -84,7 +84,7 @@ Public Class PrbVnt
     End Sub
 
     <Fact>
-    Public Sub J10_Acerca_De()
+    Public Sub Acerca_De()
         Dim Frm As GE_GnrIfo = Frm_Crg()
         Dim Txt As String = ""
         Dlg_Ctl(Function() Application.OpenForms.OfType(Of GE_DlgAbt).FirstOrDefault,
@@ -100,7 +100,7 @@ Public Class PrbVnt
     End Sub
 
     <Fact>
-    Public Sub J5_Programacion_Diaria()
+    Public Sub Programacion_Diaria()
         Dim Fldr As String = Fldr_Nvo()
         ' No server answers, so there is nothing to send.
         Dim Frm As GE_GnrIfo = Frm_Crg(Sub()
@@ -132,7 +132,7 @@ Public Class PrbVnt
     ' The program itself, started with /I: its window starts minimized and out of the taskbar, and
     ' its title, as X shows it, counts down to the send. Brought back, a click on Det stops it.
     <Fact>
-    Public Sub J6_Inicio_Batch()
+    Public Sub Inicio_Batch()
         Dim Frm As GE_GnrIfo = Frm_Crg()
         Dim Det As Drawing.Point = Frm.PointToClient(Frm.cmdDet.PointToScreen(New Drawing.Point(Frm.cmdDet.Width \ 2, Frm.cmdDet.Height \ 2)))
         Frm.Dispose()
@@ -176,7 +176,7 @@ Public Class PrbVnt
     End Function
 
     <Fact>
-    Public Sub J7_Bandeja()
+    Public Sub Bandeja()
         Dim Frm As GE_GnrIfo = Frm_Crg()
 
         ' Closing as the user hides it to the tray.
